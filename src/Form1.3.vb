@@ -37,7 +37,7 @@ Partial Public Class Form1
         selResize.SelectedIndex = 1
         SelPattern.SelectedIndex = 0
         selMipmaps.SelectedIndex = 1
-        lbPasta.SelectedIndex = 0
+        If lbPasta.Items.Count > 0 Then lbPasta.SelectedIndex = 0
 
         Text = Text & " - " & Strings.Left(My.Application.Info.Version.ToString, 5)
 
