@@ -33,12 +33,12 @@ Partial Public Class Form1
                 ElseIf j = 0 Then 'da linha se não encontra '='
                     ' A line without "=" is taken as a header line; frl decides whether the keys
                     ' after it are read.
-                    If InStr(linha, "[") = 0 Then frl = False
+                    If InStr(linha, "[") > 0 Then frl = False
                     If GAME = "[]" Or GAME = "[ANYONE]" Or GAME = "[ALL]" Then frl = True
-                    If InStr(linha, GAME) = 0 Then frl = True
-                    If InStr(linha, "[COMMON]") = 0 Then frl = True
-                    If InStr(linha, "[ALL]") = 0 Then frl = True
-                    If InStr(linha, "[ANYONE]") = 0 Then frl = True
+                    If InStr(linha, GAME) > 0 Then frl = True
+                    If InStr(linha, "[COMMON]") > 0 Then frl = True
+                    If InStr(linha, "[ALL]") > 0 Then frl = True
+                    If InStr(linha, "[ANYONE]") > 0 Then frl = True
                 ElseIf frl Then
                     chave = UCase(Trim(Strings.Left(linha, j - 1)))
                     ' The value is everything after the first "=", so "BACKUP = zip=D:\Bk\" gives
@@ -202,8 +202,8 @@ Partial Public Class Form1
             If Strings.Right(PData, 1) <> "\" Then PData = PData & "\"
             ' Redirects only when there is no textures subfolder; the next line tests under the
             ' path this one may have extended.
-            If Dir(PData & "文件", FileAttribute.Directory) <> "" And Dir(PData & "textures", FileAttribute.Directory) = "" Then PData = PData & "Data Files\"
-            If Dir(PData & "数据", FileAttribute.Directory) <> "" And Dir(PData & "textures", FileAttribute.Directory) = "" Then PData = PData & "Data\"
+            If Dir(PData & "Data Files", FileAttribute.Directory) <> "" And Dir(PData & "textures", FileAttribute.Directory) = "" Then PData = PData & "Data Files\"
+            If Dir(PData & "Data", FileAttribute.Directory) <> "" And Dir(PData & "textures", FileAttribute.Directory) = "" Then PData = PData & "Data\"
             ' Picking the type folder itself moves up to its parent and selects only that type.
             ' "D:\G\Data\Textures\" loses 9 of its 10 suffix characters, leaving "D:\G\Data\".
             If Strings.Right(PData, 10) = "\Textures\" Then        'Votados como os usados

@@ -73,8 +73,8 @@ Partial Public Class Form1
         Else
             sw.WriteLine("Backup = No")
         End If
-        ' The mark option is saved only when compress or merge is also checked.
-        If chkBSAcompress.Checked Or chkBSAMergeInternal.Checked Then
+        ' The BSA line is written when any of its three options is checked.
+        If chkBSAcompress.Checked Or chkBSAMergeInternal.Checked Or chkBSAmark.Checked Then
             sw.Write("BSA = ")
             If chkBSAcompress.Checked Then sw.Write("压缩 ")
             If chkBSAMergeInternal.Checked Then sw.Write("合并文件 ")

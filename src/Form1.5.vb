@@ -473,7 +473,7 @@ Partial Public Class Form1
         If chkDXT3.Checked = False Then
             PDDS &= "0"
         Else
-            Select Case SelDXT1a.SelectedIndex
+            Select Case SelDXT3.SelectedIndex
                 Case 0
                     PDDS &= "3"
                 Case Else

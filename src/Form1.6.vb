@@ -278,11 +278,11 @@ Saida:
         If sender.Name = "Button7" Then SL = True Else SL = False
         For N = 0 To lstBSA.Items.Count - 1
             ' Preserved archives are always left unchecked, whichever button was pressed.
-            If ChkPreserve(SemPasta(lstBSA.Items(N))).preserve = True Then
+            If ChkPreserve(Trim(Strings.Left(lstBSA.Items(N), 40))).preserve = True Then
                 lstBSA.SetItemChecked(N, False)
             Else
                 blFile = FreeFile()
-                FileOpen(blFile, PData & Trim(Strings.Left(lstBSA.Items(N), 40)), OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
+                FileOpen(blFile, lbPasta.Text & Trim(Strings.Left(lstBSA.Items(N), 40)), OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
                 FileGet(blFile, ordi, 13)
                 FileClose(blFile)
                 ' Any set bit above the low byte, the mark bit included, keeps the archive
