@@ -32,3 +32,30 @@ Friend Module Ambiente
         End Get
     End Property
 End Module
+
+Friend Module Arquivos
+    ''' <summary>Writes a test texture with ImageMagick, from its options.</summary>
+    Sub FazerDDS(ByVal arquivo As String, ByVal opcoes As String)
+        Dim info As New ProcessStartInfo("convert", opcoes & " """ & Replace(arquivo, "\", "/") & """")
+        info.UseShellExecute = False
+        Using p As Process = Process.Start(info)
+            p.WaitForExit()
+        End Using
+    End Sub
+
+    Public Const SemAlfa As String = "-size 64x64 gradient:red-blue -define dds:compression=none -define dds:mipmaps=0"
+    Public Const AlfaGradual As String = "-size 64x64 gradient:red-blue ( -size 64x64 gradient:white-black ) -alpha off -compose copy_opacity -composite -define dds:compression=none -define dds:mipmaps=0"
+    Public Const Otimizada As String = "-size 64x64 gradient:red-blue -define dds:compression=dxt1"
+
+    ''' <summary>Runs Debian's 7z in the working folder and returns what it printed.</summary>
+    Function SeteZip(ByVal argumentos As String) As String
+        Dim info As New ProcessStartInfo("7z", Replace(argumentos, "\", "/"))
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Using p As Process = Process.Start(info)
+            Dim saida As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return saida
+        End Using
+    End Function
+End Module
