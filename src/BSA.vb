@@ -694,11 +694,12 @@ Module BSA
 
     Private Function DentroDaPasta(ByVal pasta As String, ByVal caminho As String) As Boolean
         Try
-            Dim baseFull As String = IO.Path.GetFullPath(pasta)
+            ' Paths are written with "\", which is not a separator on every host.
+            Dim baseFull As String = IO.Path.GetFullPath(Replace(pasta, "\", IO.Path.DirectorySeparatorChar))
             If Not baseFull.EndsWith(IO.Path.DirectorySeparatorChar.ToString()) Then
                 baseFull &= IO.Path.DirectorySeparatorChar
             End If
-            Dim full As String = IO.Path.GetFullPath(caminho)
+            Dim full As String = IO.Path.GetFullPath(Replace(caminho, "\", IO.Path.DirectorySeparatorChar))
             Return full.StartsWith(baseFull, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
             Return False

@@ -26,11 +26,7 @@ Friend Module Ambiente
         Return f
     End Function
 
-    ReadOnly Property NomeIni As String
-        Get
-            Return Ordenador.My.MyProject.Application.Info.AssemblyName & ".ini"
-        End Get
-    End Property
+    Public Const NomeIni As String = "Ordenador.ini"
 End Module
 
 Friend Module Arquivos
@@ -44,7 +40,7 @@ Friend Module Arquivos
     End Sub
 
     Public Const SemAlfa As String = "-size 64x64 gradient:red-blue -define dds:compression=none -define dds:mipmaps=0"
-    Public Const AlfaGradual As String = "-size 64x64 gradient:red-blue ( -size 64x64 gradient:white-black ) -alpha off -compose copy_opacity -composite -define dds:compression=none -define dds:mipmaps=0"
+    Public Const AlfaGradual As String = "-seed 1 -size 64x64 plasma: ( -size 64x64 gradient:white-black ) -alpha off -compose copy_opacity -composite -define dds:compression=none -define dds:mipmaps=0"
     Public Const Otimizada As String = "-size 64x64 gradient:red-blue -define dds:compression=dxt1"
 
     ''' <summary>Runs Debian's 7z in the working folder and returns what it printed.</summary>

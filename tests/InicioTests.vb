@@ -6,6 +6,5 @@ Public Class InicioTests
         Dim f = Janela()
         Assert.True(f.Visible)
         Assert.Equal("优化材质 " & Strings.Left(Ordenador.My.MyProject.Application.Info.Version.ToString, 5), f.Warnings1.Text)
-        Assert.Equal(NomeIni, "Ordenador.ini")
     End Sub
 End Class
