@@ -8,3 +8,19 @@ Public Class InicioTests
         Assert.Equal("优化材质 " & Strings.Left(Ordenador.My.MyProject.Application.Info.Version.ToString, 5), f.Warnings1.Text)
     End Sub
 End Class
+
+Public Class FerramentasTests
+    <Fact>
+    Sub AutoTesteAcusaFerramentaAusenteOuFalha()
+        NovaPasta()
+        Assert.True(Ordenador.Devices.TestarExecutavel("adpdds", False))
+        Assert.True(Ordenador.Devices.TestarExecutavel("7z", False))
+        Assert.True(Ordenador.Devices.TestarExecutavel("RAR", False))
+        Assert.False(File.Exists("bin\test.dds") Or File.Exists("bin\test.7z") Or File.Exists("bin\test.bmp"))
+        Kill("bin\rar.exe")
+        Assert.False(Ordenador.Devices.TestarExecutavel("rar", False))
+        File.WriteAllText("bin\7z.exe", "#!/bin/sh" & vbLf & "exit 0" & vbLf)
+        Assert.False(Ordenador.Devices.TestarExecutavel("7z", False))
+        Assert.False(Ordenador.Devices.TestarExecutavel("zip", False))
+    End Sub
+End Class
