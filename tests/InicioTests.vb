@@ -4,7 +4,13 @@ Public Class InicioTests
         NovaPasta()
         File.WriteAllText("Warning.txt", "aviso")
         Dim f = Janela()
+        Dim aplicacao = Ordenador.My.MyProject.Application
+        Dim protegido = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        aplicacao.GetType().GetMethod("OnCreateMainForm", protegido).Invoke(aplicacao, Nothing)
+        Assert.Same(f, GetType(ApplicationServices.WindowsFormsApplicationBase).GetProperty("MainForm", protegido).GetValue(aplicacao))
         Assert.True(f.Visible)
+        Assert.NotNull(f.btStart.Image)
+        Assert.NotNull(f.Icon)
         Assert.Equal("优化材质 " & Strings.Left(Ordenador.My.MyProject.Application.Info.Version.ToString, 5), f.Warnings1.Text)
     End Sub
 End Class
