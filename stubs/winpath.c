@@ -25,7 +25,7 @@ static int exists(const char *p)
     return real_lstat(p, &st) == 0;
 }
 
-/* Writes the host form of path into out (size PATH_MAX) and returns it. */
+/* Writes the host form of path into out (4096 bytes) and returns it. */
 static const char *map(const char *path, char *out)
 {
     static DIR *(*real_opendir)(const char *);
