@@ -445,7 +445,7 @@ Module BSA
                 IsDDS = False
                 If Form1.chkBSAMergeInternal.Checked Then
                     For x = 0 To i
-                        For y = 0 To UBound(a.pst(x).arq) - 1
+                        For y = 0 To UBound(a.pst(x).arq)
                             If x = i And y = j Then
                                 Exit For
                             End If

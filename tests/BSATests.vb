@@ -119,17 +119,17 @@ Public Class BSATests
         Dim pasta = NovaPasta()
         Dim f = Preparar(pasta, "BSA = 压缩 合并文件 标记" & vbNewLine & "BSA_COMPRESS = dds nif")
         Dim pronta = Textura(pasta, Otimizada)
-        EscreverBSA(pasta & "jogo\Twins.bsa", 3, {"textures\a.dds", "textures\b.dds", "meshes\a.nif"}, {pronta, pronta, Malha})
+        EscreverBSA(pasta & "jogo\Twins.bsa", 3, {"textures\a\x.dds", "textures\b\y.dds", "meshes\a.nif"}, {pronta, pronta, Malha})
 
         Otimizar(f)
 
         Dim posicoes As New Dictionary(Of String, Integer)
         Dim lido = LerBSA(pasta & "jogo\Twins.bsa", posicoes)
-        Assert.Equal(pronta, lido("textures\a.dds"))
-        Assert.Equal(pronta, lido("textures\b.dds"))
+        Assert.Equal(pronta, lido("textures\a\x.dds"))
+        Assert.Equal(pronta, lido("textures\b\y.dds"))
         Assert.Equal(Malha, lido("meshes\a.nif"))
-        Assert.Equal(posicoes("textures\a.dds"), posicoes("textures\b.dds"))
-        Assert.Contains("Unified: ...\b.dds = ...\a.dds", f.txtLog.Text)
+        Assert.Equal(posicoes("textures\a\x.dds"), posicoes("textures\b\y.dds"))
+        Assert.Contains("Unified: ...\y.dds = ...\x.dds", f.txtLog.Text)
         Assert.Contains("TWINS.BSA => 压缩 (", f.txtLog.Text)
         Assert.Equal(7 Or &H80000000, BitConverter.ToInt32(File.ReadAllBytes(pasta & "jogo\Twins.bsa"), 12))
     End Sub
