@@ -1,8 +1,8 @@
 Public Class InicioTests
     <Fact>
     Sub JanelaAbreComAutoTesteAprovado()
-        NovaPasta()
-        File.WriteAllText("Warning.txt", "aviso")
+        Dim pasta = NovaPasta()
+        File.WriteAllText("Warning.txt", "aviso" & vbLf)
         Dim f = Janela()
         Dim aplicacao = Ordenador.My.MyProject.Application
         Dim protegido = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
@@ -12,6 +12,19 @@ Public Class InicioTests
         Assert.NotNull(f.btStart.Image)
         Assert.NotNull(f.Icon)
         Assert.Equal("优化材质 " & Strings.Left(Ordenador.My.MyProject.Application.Info.Version.ToString, 5), f.Warnings1.Text)
+
+        ' Started from another folder and given this one, the program works in this one: its
+        ' Warning.txt reaches notepad, which prints it.
+        Dim info As New ProcessStartInfo("mono", "Ordenador.exe """ & Replace(pasta, "\", "") & """")
+        info.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Using programa As Process = Process.Start(info)
+            Dim linha = programa.StandardOutput.ReadLineAsync()
+            linha.Wait(60000)
+            programa.Kill()
+            Assert.Equal("aviso", linha.Result)
+        End Using
     End Sub
 End Class
 
