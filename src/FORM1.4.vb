@@ -197,6 +197,8 @@ Partial Public Class Form1
         Dim dResult As DialogResult = diaPasta.ShowDialog()
         If dResult = System.Windows.Forms.DialogResult.OK Then
             PData = diaPasta.SelectedPath
+            ' Mono's dialog gives the path with "/"; Windows gives it with "\".
+            PData = Replace(PData, "/", "\")
             ' The tests below append subfolder names and compare suffixes, so the path must end in
             ' "\".
             If Strings.Right(PData, 1) <> "\" Then PData = PData & "\"

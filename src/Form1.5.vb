@@ -201,6 +201,8 @@ Partial Public Class Form1
             Progresso.Maximum = UBound(arquivos) + 5
             Progresso.Value = 0
             For Each file In arquivos
+                ' Mono lists names as folder\/name, with "/"; Windows gives folder\name.
+                file = Replace(Replace(file, "\/", "\"), "/", "\")
                 Progresso.Value += 1
                 ' btStop.Enabled turning False is the stop signal. The DoEvents call inside OptDDS
                 ' lets the click be handled between files.
@@ -244,15 +246,16 @@ Partial Public Class Form1
             ' same archive.
             bakfile &= Format(Now, "yyyy-MM-dd-HHmm")
             ' Option Compare Text lets this match "7z" as well.
+            ' "Textures\*.*" is quoted: Mono's Process.Start drops an unquoted "\".
             If selBackup.Text = "7Z" Then
                 bakfile &= ".7z"
                 proc.StartInfo.FileName = "bin\7z.exe"
-                proc.StartInfo.Arguments = "a -r -y " & """" & bakfile & """" & " Textures\*.* *.esp *.esm *.dds *.png *.tga *.bmp *.nif *.wav *.mp3"
+                proc.StartInfo.Arguments = "a -r -y " & """" & bakfile & """" & " ""Textures\*.*"" *.esp *.esm *.dds *.png *.tga *.bmp *.nif *.wav *.mp3"
             Else
                 bakfile &= ".rar"
                 proc.StartInfo.FileName = "bin\rar.exe"
                 ' rar "m" moves the files out of tmp, while 7z "a" leaves them in place.
-                proc.StartInfo.Arguments = "m -r -y -m1 " & """" & bakfile & """" & " Textures\*.* *.esp *.esm *.dds *.png *.tga *.bmp *.nif *.wav *.mp3"
+                proc.StartInfo.Arguments = "m -r -y -m1 " & """" & bakfile & """" & " ""Textures\*.*"" *.esp *.esm *.dds *.png *.tga *.bmp *.nif *.wav *.mp3"
             End If
             proc.StartInfo.WorkingDirectory = "tmp"
             proc.StartInfo.UseShellExecute = False

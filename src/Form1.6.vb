@@ -235,6 +235,8 @@ Partial Public Class Form1
             ' start at byte offset 12. The file is opened shared and read-only, so listing never
             ' changes it.
             For Each File As String In Directory.GetFiles(lbPasta.Text, "*.bsa", SearchOption.TopDirectoryOnly)
+                ' Mono lists names as folder\/name, with "/"; Windows gives folder\name.
+                File = Replace(Replace(File, "\/", "\"), "/", "\")
                 teste = FreeFile()
                 FileOpen(teste, File, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
                 FileGet(teste, N, 13)

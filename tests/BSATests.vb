@@ -31,10 +31,9 @@ Public Class BSATests
         f.chkBSA.Checked = True
         Dim linhas = f.lstBSA.Items.Cast(Of String)().OrderBy(Function(l) l).ToList()
         Assert.Equal(3, linhas.Count)
-        ' Mono lists a folder written with "\" as "folder\/name", so a name here may keep that "/".
-        Assert.EndsWith("Other.bsa", Trim(Left(linhas(0), 40)))
+        Assert.Equal("Other.bsa", Trim(Left(linhas(0), 40)))
         Assert.Equal(Right(Space(13) & Format(FileLen(pasta & "jogo\Other.bsa"), "#,###,###"), 13) & " O  ", Mid(linhas(0), 41))
-        Assert.EndsWith("Packed.bsa", Trim(Left(linhas(1), 40)))
+        Assert.Equal("Packed.bsa", Trim(Left(linhas(1), 40)))
         Assert.EndsWith(" CM", linhas(1))
         Assert.EndsWith("    ", linhas(2))
         Assert.Equal(1, f.TabControl1.SelectedIndex)
@@ -44,7 +43,7 @@ Public Class BSATests
     Sub SelecionarTodosDeixaPreservadosEMarcados()
         Dim pasta = NovaPasta()
         MkDir(pasta & "outro")
-        Dim f = Preparar(pasta, "SKIP_FILE = *Kept.bsa")
+        Dim f = Preparar(pasta, "SKIP_FILE = Kept.bsa")
         f.lbPasta.Items.Add(pasta & "outro\")
         f.lbPasta.SelectedIndex = 1
         Assert.Equal(pasta & "jogo\", f.PData)
@@ -53,7 +52,7 @@ Public Class BSATests
         EscreverBSA(pasta & "outro\Marked.bsa", 3 Or &H80000000, {"meshes\a.nif"}, {Malha})
         f.chkBSA.Checked = True
         f.Button7.PerformClick()
-        Assert.Equal({"A.bsa"}, f.lstBSA.CheckedItems.Cast(Of String)().Select(Function(l) Trim(Left(l, 40)).TrimStart("/"c)).ToArray())
+        Assert.Equal({"A.bsa"}, f.lstBSA.CheckedItems.Cast(Of String)().Select(Function(l) Trim(Left(l, 40))).ToArray())
         f.Button8.PerformClick()
         Assert.Empty(f.lstBSA.CheckedItems)
     End Sub
@@ -85,6 +84,8 @@ Public Class BSATests
         Assert.True(FileLen(pasta & "jogo\Plain.bsa") < tamanho)
         Assert.Equal(3, BitConverter.ToInt32(File.ReadAllBytes(pasta & "jogo\Plain.bsa"), 12))
         Assert.Equal(tamanho, FileLen(pasta & "backup\Plain.bsa.000.bak"))
+        Assert.Contains("Checking: PLAIN.BSA" & vbCrLf, f.txtLog.Text)
+        Assert.Contains("备份: " & pasta & "backup\Plain.bsa.000.bak", f.txtLog.Text)
         Assert.Contains("PLAIN.BSA => 优化 (", f.txtLog.Text)
         Assert.Contains("PLAIN.BSA: textures\plain.dds", f.txtLog.Text)
         Assert.False(Directory.Exists("bsatmp"))

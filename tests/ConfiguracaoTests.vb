@@ -37,14 +37,13 @@ Public Class ConfiguracaoTests
     <Fact>
     Sub RegrasDoIniMudamOQueOConversorRecebe()
         Dim pasta = NovaPasta()
-        MkDir(pasta & "mod") : MkDir(pasta & "mod\Textures") : MkDir(pasta & "bak")
-        For Each nome As String In {"top", "plain", "common", "other", "own"}
+        MkDir(pasta & "mod") : MkDir(pasta & "mod\Textures") : MkDir(pasta & "mod\Textures\sky") : MkDir(pasta & "bak")
+        For Each nome As String In {"top", "plain", "common", "other", "own", "sky\cloud"}
             FazerDDS(pasta & "mod\Textures\" & nome & ".dds", SemAlfa)
         Next
-        ' Mono lists a folder written with "\" as "folder\/name", so the rules here match by suffix.
         File.WriteAllText(NomeIni, String.Join(vbNewLine, {"Last_Folder = " & pasta & "mod\", "Backup = 7z = " & pasta & "bak\",
-            "SKIP_FILE = *top.dds", "(max) SKIP_FILE = *plain.dds", "(min) SET_NOMIPMAP = *plain.dds // comment",
-            "[COMMON]", "SKIP_FILE = *common.dds", "[辐射3]", "SKIP_FILE = *other.dds", "[上古卷轴4：湮没]", "SET_ICON16X16 = *own.dds"}))
+            "SKIP_FILE = top.dds", "SKIP_FOLDER = textures\sky", "(max) SKIP_FILE = plain.dds", "(min) SET_NOMIPMAP = plain.dds // comment",
+            "[COMMON]", "SKIP_FILE = common.dds", "[辐射3]", "SKIP_FILE = other.dds", "[上古卷轴4：湮没]", "SET_ICON16X16 = own.dds"}))
         Dim f = Janela()
         f.selGame.Text = "上古卷轴4：湮没"
 
@@ -52,6 +51,7 @@ Public Class ConfiguracaoTests
 
         Assert.DoesNotContain("top.dds", f.txtLog.Text)
         Assert.DoesNotContain("common.dds", f.txtLog.Text)
+        Assert.DoesNotContain("cloud.dds", f.txtLog.Text)
         Assert.Contains("plain.dds" & vbNewLine & " ... R8G8B8 64x64 1 mipmaps => DXT1 64x64 1 mipmaps", f.txtLog.Text)
         Assert.Contains("other.dds" & vbNewLine & " ... R8G8B8 64x64 1 mipmaps => DXT1 64x64 7 mipmaps", f.txtLog.Text)
         Assert.Contains("own.dds" & vbNewLine & " ... R8G8B8 64x64 1 mipmaps => DXT1 16x16 5 mipmaps", f.txtLog.Text)

@@ -2,13 +2,13 @@ Public Class TexturasTests
     ''' <summary>A mod folder with a few textures of different kinds and junk, and a backup folder.</summary>
     Private Function PrepararMod(ByVal f As Ordenador.Form1, ByVal pasta As String) As String
         Dim mods As String = pasta & "mod\"
-        MkDir(mods) : MkDir(mods & "Textures") : MkDir(pasta & "backup")
+        MkDir(mods) : MkDir(mods & "Textures") : MkDir(mods & "Textures\armor") : MkDir(pasta & "backup")
         FazerDDS(mods & "Textures\plain.dds", SemAlfa)
-        FazerDDS(mods & "Textures\graded.dds", AlfaGradual)
+        FazerDDS(mods & "Textures\armor\graded.dds", AlfaGradual)
         FazerDDS(mods & "Textures\done.dds", Otimizada)
         FazerDDS(mods & "Textures\x.dds", Otimizada)
         FileCopy(mods & "Textures\plain.dds", mods & "Textures\x.tga")
-        File.WriteAllText(mods & "Textures\thumbs.db", "junk")
+        File.WriteAllText(mods & "Textures\armor\thumbs.db", "junk")
         f.lbPasta.Items.Add(mods)
         f.lbPasta.SelectedIndex = 0
         f.selBackupFolder.Text = pasta & "backup\"
@@ -27,16 +27,17 @@ Public Class TexturasTests
         f.btStart.PerformClick()
 
         Assert.Contains("plain.dds" & vbNewLine & " ... R8G8B8 64x64 1 mipmaps => DXT1 64x64 7 mipmaps", f.txtLog.Text)
-        Assert.Contains("graded.dds" & vbNewLine & " ... A8R8G8B8 64x64 1 mipmaps => DXT5", f.txtLog.Text)
-        Assert.Contains("thumbs.db" & vbNewLine & " ... removed", f.txtLog.Text)
+        Assert.Contains("Textures\armor\graded.dds" & vbNewLine & " ... A8R8G8B8 64x64 1 mipmaps => DXT5", f.txtLog.Text)
+        Assert.Contains("Textures\armor\thumbs.db" & vbNewLine & " ... removed", f.txtLog.Text)
         Assert.Contains("x.tga", f.txtLog.Text)
         Assert.DoesNotContain("done.dds", f.txtLog.Text)
         Assert.True(FileLen(mods & "Textures\plain.dds") < antes)
-        Assert.False(File.Exists(mods & "Textures\thumbs.db"))
+        Assert.False(File.Exists(mods & "Textures\armor\thumbs.db"))
         Assert.Equal(f.Free, CLng(f.txtFree.Text))
         Assert.Contains(" - " & Format(f.Free, "#,##0") & " = ", f.txtLog.Text)
         Assert.Matches("Len: [0-9,]+ - [0-9,]+ = [0-9,]+ bytes", f.txtLog.Text)
-        Assert.Single(Directory.GetFiles(pasta & "backup", "*.7z"))
+        Dim arquivo As String = Assert.Single(Directory.GetFiles(pasta & "backup", "*.7z"))
+        Assert.Contains("textures/armor/thumbs.db", SeteZip("l """ & arquivo & """"))
         Assert.Contains("Backup file: " & pasta & "backup\", f.txtLog.Text)
         Assert.False(Directory.Exists("tmp"))
         Assert.StartsWith(f.txtLog.Text, File.ReadAllText("Ordenador.log"))
@@ -52,14 +53,15 @@ Public Class TexturasTests
         Dim f = Janela()
         Dim mods = PrepararMod(f, pasta)
         f.selBackup.SelectedIndex = 1
-        Dim original As Byte() = File.ReadAllBytes(mods & "Textures\plain.dds")
+        Dim original As Byte() = File.ReadAllBytes(mods & "Textures\armor\graded.dds")
 
         f.btStart.PerformClick()
 
         Dim arquivo As String = Assert.Single(Directory.GetFiles(pasta & "backup", "*.rar"))
         Assert.Contains("Backup file: " & pasta & "backup\" & Path.GetFileName(arquivo), f.txtLog.Text)
         SeteZip("x -o" & pasta & "aberto """ & arquivo & """")
-        Assert.Equal(original, File.ReadAllBytes(pasta & "aberto/textures/plain.dds"))
+        Assert.Equal(original, File.ReadAllBytes(pasta & "aberto/textures/armor/graded.dds"))
+        Assert.True(File.Exists(pasta & "aberto/textures/armor/thumbs.db"))
         Assert.False(File.Exists(pasta & "aberto/textures/done.dds"))
         Assert.False(Directory.Exists("tmp"))
     End Sub
@@ -78,7 +80,7 @@ Public Class TexturasTests
 
         f.btStart.PerformClick()
 
-        Assert.True(File.Exists(mods & "Textures\thumbs.db") Or File.Exists(mods & "Textures\x.tga"))
+        Assert.True(File.Exists(mods & "Textures\armor\thumbs.db") Or File.Exists(mods & "Textures\x.tga"))
         Assert.Contains("Done!", f.txtLog.Text)
     End Sub
 
@@ -109,18 +111,28 @@ Public Class TexturasTests
         Dim pasta = NovaPasta()
         Dim f = Janela()
         MkDir(pasta & "jogo") : MkDir(pasta & "jogo\Data Files")
+        File.WriteAllText(pasta & "jogo\Morrowind.exe", "")
         MkDir(pasta & "velho")
+        MkDir(pasta & "mod") : MkDir(pasta & "mod\Textures")
         ' The dialog opens on PData; a timer presses its OK as the user would.
         f.PData = Replace(pasta, "\", "") & "/jogo"
         EscolherNaCaixa(f)
         Assert.Equal(f.PData, f.lbPasta.Text)
-        Assert.EndsWith("jogo\Data Files\", f.PData)
+        Assert.Equal(Replace(pasta, "/", "\") & "jogo\Data Files\", f.PData)
+        Assert.Equal("上古卷轴3：晨风", f.selGame.Text)
+
+        ' Choosing a mod's Textures folder moves up to the mod and ticks textures alone.
+        f.chkTEX.Checked = False
+        f.PData = Replace(pasta, "\", "") & "/mod/Textures"
+        EscolherNaCaixa(f)
+        Assert.Equal(Replace(pasta, "/", "\") & "mod\", f.lbPasta.Text)
+        Assert.True(f.chkTEX.Checked)
 
         ' A folder that no longer exists opens the dialog on its nearest parent.
         f.PData = pasta & "velho\sumiu\mais"
         EscolherNaCaixa(f)
         Assert.EndsWith("velho\", f.PData)
-        Assert.Equal(2, f.lbPasta.Items.Count)
+        Assert.Equal(3, f.lbPasta.Items.Count)
     End Sub
 
     Private Sub EscolherNaCaixa(ByVal f As Ordenador.Form1)
