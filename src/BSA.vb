@@ -278,6 +278,8 @@ Module BSA
                                         FileGet(ibsa0, conteudo, a.pst(i).arq(j).pos + marca + 7, False, False)
                                     Case 5
                                         k = 0
+                                        ' Every form failed: what a failed one wrote must not be packed in step 2.
+                                        If Dir(DirTMP, vbNormal) <> "" Then Kill(DirTMP)
                                         Exit For
                                 End Select
 
@@ -334,9 +336,9 @@ Module BSA
         FileOpen(ibsa1, ArqBSA & ".tmp", OpenMode.Binary, OpenAccess.Default)
 
         '写入头信息 BSA
-        u = Space(pos - 1)
-        FileGet(ibsa0, u, 1, False)
-        FilePut(ibsa1, u, 1)
+        ReDim conteudo(pos - 2)
+        FileGet(ibsa0, conteudo, 1, False, False)
+        FilePut(ibsa1, conteudo, 1)
 
         For i = 0 To a.QP - 1
             For j = 0 To a.pst(i).qarq - 1
@@ -567,7 +569,8 @@ Module BSA
                 End If
                 If Dir(ArqBSA & ".tmp", vbNormal) <> "" Then 'senao foi BACKUP
                     If Dir(ArqBSA, vbNormal) <> "" Then
-                        Rename(ArqBSA, ArqBSA & ".bak")
+                        ' An earlier run's .bak already holds the original, so it is kept.
+                        If Dir(ArqBSA & ".bak", vbNormal) <> "" Then Kill(ArqBSA) Else Rename(ArqBSA, ArqBSA & ".bak")
                     End If
                     Rename(ArqBSA & ".tmp", ArqBSA)
                     FIA.CreationTime = a.dia1

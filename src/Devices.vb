@@ -13,7 +13,7 @@ Module Devices
         Ascii2Long = Asc(Mid(Texto, 1, 1))
         Ascii2Long = Ascii2Long + (Asc(Mid(Texto, 2, 1)) << 8)
         Ascii2Long = Ascii2Long + (Asc(Mid(Texto, 3, 1)) << 16)
-        Ascii2Long = Ascii2Long + (Asc(Mid(Texto, 4, 1)) << 24)
+        Ascii2Long = Ascii2Long + (CLng(Asc(Mid(Texto, 4, 1))) << 24)
     End Function
     'Conversão de bits
     Function Long2Ascii(ByVal Valor As Long) As String
@@ -111,6 +111,8 @@ Module Devices
                 Return False
             End If
         Else
+            ' A name shorter than the text around the '*' cannot match it.
+            If Len(Arquivo) < Len(filtro) - 1 Then Return False
             nome = Left(Arquivo, pos - 1)
             If (StrComp(nome, Left(filtro, pos - 1), CompareMethod.Text) <> 0) Then Return False
             nome = Right(Arquivo, Len(filtro) - pos)

@@ -110,10 +110,10 @@ Partial Public Class Form1
                                 If selBackupFolder.Text = "" Then selBackupFolder.Text = "C:\Textures Backup\"
                                 Dim erro As Exception
                                 Try
-                                    ' Dir gets the path without its last character, the trailing
-                                    ' "\" the default folder ends with. Any error from the check
-                                    ' or from creating the folder falls back to the default.
-                                    If Dir(Strings.Left(selBackupFolder.Text, selBackupFolder.Text.Length - 1), FileAttribute.Directory) = "" Then CriarPasta(selBackupFolder.Text)
+                                    ' Dir gets the path without its trailing "\", which the
+                                    ' default folder ends with. Any error from the check or from
+                                    ' creating the folder falls back to the default.
+                                    If Dir(selBackupFolder.Text.TrimEnd("\"c), FileAttribute.Directory) = "" Then CriarPasta(selBackupFolder.Text)
                                 Catch erro
                                     selBackupFolder.Text = "C:\Textures Backup\"
                                 End Try

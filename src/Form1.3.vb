@@ -7,7 +7,8 @@ Partial Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Argument As String
         'change drive and dir
-        Argument = Command$()
+        ' A folder with spaces arrives in quotes, which no path may hold.
+        Argument = Replace(Command$(), """", "")
         If Argument <> "" Then
             ' Changing drive and folder makes the relative .ini, .log and warning file names
             ' resolve in the given folder.

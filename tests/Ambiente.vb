@@ -26,6 +26,21 @@ Friend Module Ambiente
         Return f
     End Function
 
+    ''' <summary>Presses the given button of the next box shown over the window, once it opens.</summary>
+    Sub ResponderCaixa(ByVal f As Form, ByVal botao As Func(Of Form, IButtonControl))
+        Dim relogio As New Timer With {.Interval = 50}
+        AddHandler relogio.Tick, Sub()
+                                     For Each caixa As Form In Application.OpenForms
+                                         If caixa IsNot f AndAlso botao(caixa) IsNot Nothing Then
+                                             relogio.Stop()
+                                             botao(caixa).PerformClick()
+                                             Exit For
+                                         End If
+                                     Next
+                                 End Sub
+        relogio.Start()
+    End Sub
+
     Public Const NomeIni As String = "Ordenador.ini"
 End Module
 

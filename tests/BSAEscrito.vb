@@ -28,13 +28,13 @@ Friend Module BSAEscrito
                 w.Write(valor)
             Next
             For Each p As String In pastas
-                w.Write(0L) : w.Write(nomes.Count(Function(n) Pasta(n) = p)) : w.Write(0)
+                w.Write(Hash) : w.Write(nomes.Count(Function(n) Pasta(n) = p)) : w.Write(0)
             Next
             For Each p As String In pastas
                 w.Write(CByte(p.Length + 1)) : w.Write(Text.Encoding.ASCII.GetBytes(p & Chr(0)))
                 For i As Integer = 0 To nomes.Length - 1
                     If Pasta(nomes(i)) <> p Then Continue For
-                    w.Write(0L) : w.Write(corpo(i).Length) : w.Write(posicao)
+                    w.Write(Hash) : w.Write(corpo(i).Length) : w.Write(posicao)
                     posicao += corpo(i).Length
                 Next
             Next
@@ -51,6 +51,9 @@ Friend Module BSAEscrito
         End Using
         Return posicao
     End Function
+
+    ''' <summary>The hash every record gets: bytes above 127, as real archives have.</summary>
+    Public Const Hash As Long = &H9F00E980FF408141L
 
     Private Function Pasta(ByVal nome As String) As String
         Return Left(nome, InStrRev(nome, "\") - 1)

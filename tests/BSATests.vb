@@ -75,9 +75,18 @@ Public Class BSATests
         Dim f = Preparar(pasta, "")
         Dim original = Textura(pasta, SemAlfa)
         Dim tamanho = EscreverBSA(pasta & "jogo\Plain.bsa", 3, {"textures\plain.dds", "meshes\a.nif"}, {original, Malha})
+        Dim cabecalho = File.ReadAllBytes(pasta & "jogo\Plain.bsa").Take(36 + 2 * 16).ToArray()
 
-        Otimizar(f)
+        ' Run as on a Windows whose ANSI code page is double-byte (Chinese).
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("zh-CN")
+        Try
+            Otimizar(f)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
 
+        Assert.Equal(cabecalho, File.ReadAllBytes(pasta & "jogo\Plain.bsa").Take(36 + 2 * 16).ToArray())
         Dim lido = LerBSA(pasta & "jogo\Plain.bsa")
         Assert.Equal("DXT1", Text.Encoding.ASCII.GetString(lido("textures\plain.dds"), 84, 4))
         Assert.Equal(Malha, lido("meshes\a.nif"))
@@ -113,6 +122,46 @@ Public Class BSATests
         Assert.Equal(7, BitConverter.ToInt32(File.ReadAllBytes(pasta & "jogo\Packed.bsa"), 12))
         Assert.Contains("PACKED.BSA => 优化 (", f.txtLog.Text)
         Assert.True(File.Exists(pasta & "backup\Packed.bsa.000.bak"))
+    End Sub
+
+    <Fact>
+    Sub TexturaQueNaoAbreFicaComoEstava()
+        Dim pasta = NovaPasta()
+        Dim f = Preparar(pasta, "")
+        ' A texture whose stream breaks partway: stored blocks, then a block of the reserved type.
+        Dim original = Textura(pasta, Replace(SemAlfa, "64x64", "512x256"))
+        Dim fluxo As New List(Of Byte)(BitConverter.GetBytes(original.Length))
+        fluxo.AddRange(New Byte() {&H78, 1})
+        For p = 0 To 131070 Step 65535
+            fluxo.AddRange(New Byte() {0, &HFF, &HFF, 0, 0})
+            fluxo.AddRange(original.Skip(p).Take(65535))
+        Next
+        fluxo.AddRange(New Byte() {6, 0, 0, 0, 0, 0})
+        EscreverBSA(pasta & "jogo\Packed.bsa", 3, {"textures\broken.dds"}, {fluxo.ToArray()})
+        Dim bsa = File.ReadAllBytes(pasta & "jogo\Packed.bsa")
+        bsa(12) = 7
+        File.WriteAllBytes(pasta & "jogo\Packed.bsa", bsa)
+
+        Otimizar(f)
+
+        Assert.Equal(bsa, File.ReadAllBytes(pasta & "jogo\Packed.bsa"))
+        Assert.Contains("PACKED.BSA => is already optimized.", f.txtLog.Text)
+    End Sub
+
+    <Fact>
+    Sub SemBackupGuardaOBakQueJaExiste()
+        Dim pasta = NovaPasta()
+        Dim f = Preparar(pasta, "Backup = No")
+        Dim tamanho = EscreverBSA(pasta & "jogo\Plain.bsa", 3, {"textures\plain.dds"}, {Textura(pasta, SemAlfa)})
+        File.WriteAllText(pasta & "jogo\Plain.bsa.bak", "the original, from an earlier run")
+
+        ' "Enable Backup?" is answered No.
+        ResponderCaixa(f, Function(caixa) caixa.CancelButton)
+        Otimizar(f)
+
+        Assert.False(f.chkBackup.Checked)
+        Assert.True(FileLen(pasta & "jogo\Plain.bsa") < tamanho)
+        Assert.Equal("the original, from an earlier run", File.ReadAllText(pasta & "jogo\Plain.bsa.bak"))
     End Sub
 
     <Fact>

@@ -13,9 +13,12 @@ Public Class InicioTests
         Assert.NotNull(f.Icon)
         Assert.Equal("优化材质 " & Strings.Left(Ordenador.My.MyProject.Application.Info.Version.ToString, 5), f.Warnings1.Text)
 
-        ' Started from another folder and given this one, the program works in this one: its
-        ' Warning.txt reaches notepad, which prints it.
-        Dim info As New ProcessStartInfo("mono", "Ordenador.exe """ & Replace(pasta, "\", "") & """")
+        ' Started from another folder and given one whose name has a space, the program works in
+        ' that one: its Warning.txt reaches notepad, which prints it.
+        Dim outra = pasta & "meu mod\"
+        FileIO.FileSystem.CopyDirectory(pasta & "bin", outra & "bin")
+        File.WriteAllText(outra & "Warning.txt", "aviso" & vbLf)
+        Dim info As New ProcessStartInfo("mono", "Ordenador.exe """ & Replace(outra, "\", "/") & """")
         info.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
         info.UseShellExecute = False
         info.RedirectStandardOutput = True

@@ -136,17 +136,7 @@ Public Class TexturasTests
     End Sub
 
     Private Sub EscolherNaCaixa(ByVal f As Ordenador.Form1)
-        Dim relogio As New Timer With {.Interval = 50}
-        AddHandler relogio.Tick, Sub()
-                                     For Each caixa As Form In Application.OpenForms
-                                         If caixa IsNot f AndAlso caixa.AcceptButton IsNot Nothing Then
-                                             relogio.Stop()
-                                             caixa.AcceptButton.PerformClick()
-                                             Exit For
-                                         End If
-                                     Next
-                                 End Sub
-        relogio.Start()
+        ResponderCaixa(f, Function(caixa) caixa.AcceptButton)
         f.btFolderSearch.PerformClick()
     End Sub
 
