@@ -38,9 +38,6 @@ Partial Public Class Form1
 #End Region
 #Region "Basic"
     Private Sub chkTEX_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkTEX.CheckedChanged, chkWAV.CheckedChanged, chkNIF.CheckedChanged, chkRepeted.CheckedChanged, chkPattern.CheckedChanged, chkAlphaError.CheckedChanged, chkDXT3.CheckedChanged, chkDXT1a.CheckedChanged, chkDXT1c.CheckedChanged, chkMipmaps.CheckedChanged
-        Dim soI As Boolean = False
-        Dim soQ As Boolean = False
-
         ' sender is late-bound here. An empty Name ends the handler before any selector state is
         ' recomputed.
         Select Case sender.Name

@@ -18,8 +18,6 @@ Partial Public Class Form1
             End If
         End If
 
-        Dim WarnText As String
-        WarnText = Warnings1.Text
         SetToolTips()
         LoadReadme()
         Translate()

@@ -46,7 +46,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub btStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btStart.Click
-        Dim arq(1024) As String
         Dim file As String
         Dim Log As String
         Dim tamTotal As Long

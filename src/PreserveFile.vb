@@ -75,7 +75,6 @@ Module PreserveFile
 
                     ' Matches when arq1 appears anywhere in the full path.
                     If InStr(Arquivo, Preserve(cont).arq1, CompareMethod.Text) = 0 Then Continue For
-                    Arquivo = Arquivo
 
                 Case Else
                     Exit For
