@@ -25,7 +25,6 @@ Partial Public Class Form1
                 ' Text after "//", and then after ";", is dropped even inside quotes, so no value
                 ' can hold either.
                 linha = Trim(leia.ReadLine) : j = InStr(linha, "//") : If j > 0 Then linha = Trim(Strings.Left(linha, j - 1))
-                '5.2.5.11
                 j = InStr(linha, ";") : If j > 0 Then linha = Trim(Strings.Left(linha, j - 1))
                 j = InStr(linha, "=")
                 If linha = "" Then 'ignora linhas vazias
@@ -72,14 +71,13 @@ Partial Public Class Form1
                             ' filtered here.
                             If GetFolders Then lbPasta.Items.Add(conteudo)
                         Case "THREADS", "MULTITASK"
-                            '5.2.6
                             If GetFolders Then selThreads.Text = conteudo
                         Case "BSA"
                             ' These only ever check the boxes; a value lacking a word leaves its
                             ' box as it was.
-                            If GetFolders AndAlso InStr(conteudo, "压缩") > 0 Then chkBSAcompress.Checked = True  '5.2.9
+                            If GetFolders AndAlso InStr(conteudo, "压缩") > 0 Then chkBSAcompress.Checked = True
                             If GetFolders AndAlso InStr(conteudo, "合并文件") > 0 Then chkBSAMergeInternal.Checked = True
-                            If GetFolders Then If InStr(conteudo, "标记") > 0 Then chkBSAmark.Checked = True     '5.2.53
+                            If GetFolders Then If InStr(conteudo, "标记") > 0 Then chkBSAmark.Checked = True
                         Case "BACKUP", "BACKUPS"
                             If GetFolders Then
                                 j = InStr(conteudo, "=")
