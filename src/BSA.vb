@@ -1,7 +1,7 @@
 Option Compare Text
 Module BSA
 
-    Public a As sBSA
+    Public InfoBSA As sBSA
 
     Public Structure sinfo
         Dim hash As Double
@@ -64,9 +64,9 @@ Module BSA
         Dim FIA As System.IO.FileInfo
         FIA = My.Computer.FileSystem.GetFileInfo(ArqBSA)
         FIA.Attributes = IO.FileAttributes.Normal
-        a.dia1 = FIA.CreationTime
-        a.dia2 = FIA.LastWriteTime
-        a.dia3 = FIA.LastAccessTime
+        InfoBSA.dia1 = FIA.CreationTime
+        InfoBSA.dia2 = FIA.LastWriteTime
+        InfoBSA.dia3 = FIA.LastAccessTime
 
         Dim ibsa0, ibsa1, ibsa2 As Integer
 
@@ -74,12 +74,12 @@ Module BSA
         Dim x, y As Integer
         Dim opcao As Integer
 
-        Dim IsDDS As Boolean
+        Dim pronto As Boolean
 
         Dim pd, pa, pt, pos, npos As Integer
 
         Dim n, u As String
-        Dim F1 As String = ""
+        Dim unificados As String = ""
         Dim d As Byte
         Dim marca As Integer
 
@@ -96,7 +96,7 @@ Module BSA
 
         '读 BSA 信息
 
-        With a
+        With InfoBSA
             .nome = Devices.SemExtensão(Devices.SemPasta(ArqBSA))
 
             .ok = False
@@ -206,21 +206,21 @@ Module BSA
         '优化 BSA
 
         Form1.Progresso.Visible = True
-        Form1.Progresso.Maximum = a.QA * 2 + 2
+        Form1.Progresso.Maximum = InfoBSA.QA * 2 + 2
         Form1.Progresso.Value = 0
 
         CleanBSATmp()
 
-        Form1.PData = "bsatmp\" & a.nome & "\"
+        Form1.PData = "bsatmp\" & InfoBSA.nome & "\"
         Devices.CriarPasta(Form1.PData)
 
-        For i = 0 To a.QP - 1
+        For i = 0 To InfoBSA.QP - 1
 
             If Not Form1.btStop.Enabled Then
                 Exit For
             End If
 
-            For j = 0 To a.pst(i).qarq - 1
+            For j = 0 To InfoBSA.pst(i).qarq - 1
 
                 If j Mod 256 = 0 Then
                     Application.DoEvents()
@@ -230,20 +230,20 @@ Module BSA
                     Exit For
                 End If
 
-                Form1.txtObs.Text = "(Step 1/2) " & UCase(a.nome) & ".BSA: " & a.pst(i).arq(j).nome
+                Form1.txtObs.Text = "(Step 1/2) " & UCase(InfoBSA.nome) & ".BSA: " & InfoBSA.pst(i).arq(j).nome
 
                 Form1.Progresso.Value = Form1.Progresso.Value + 1
-                a.pst(i).arq(j).compress = k
+                InfoBSA.pst(i).arq(j).compress = k
 
-                If Right(a.pst(i).arq(j).nome, 4) = ".dds" Then
-                    If Not DentroDaPasta(Form1.PData, Form1.PData & a.pst(i).nome & "\" & a.pst(i).arq(j).nome) Then
+                If Right(InfoBSA.pst(i).arq(j).nome, 4) = ".dds" Then
+                    If Not DentroDaPasta(Form1.PData, Form1.PData & InfoBSA.pst(i).nome & "\" & InfoBSA.pst(i).arq(j).nome) Then
                         Continue For
                     End If
-                    DirTMP = Form1.PData & a.pst(i).nome & "\"
+                    DirTMP = Form1.PData & InfoBSA.pst(i).nome & "\"
                     Devices.CriarPasta(DirTMP)
-                    DirTMP = DirTMP & a.pst(i).arq(j).nome
+                    DirTMP = DirTMP & InfoBSA.pst(i).arq(j).nome
 
-                    If a.compressed Then 'BSA compactado
+                    If InfoBSA.compressed Then 'BSA compactado
 
                         For opcao = 0 To 5
 
@@ -256,26 +256,26 @@ Module BSA
                                     Case 0
                                         Continue For
                                     Case 1
-                                        ReDim conteudo(a.pst(i).arq(j).tam - 7)
-                                        FileGet(ibsa0, conteudo, a.pst(i).arq(j).pos + 2, False, False)
+                                        ReDim conteudo(InfoBSA.pst(i).arq(j).tam - 7)
+                                        FileGet(ibsa0, conteudo, InfoBSA.pst(i).arq(j).pos + 2, False, False)
                                     Case 2
-                                        ReDim conteudo(a.pst(i).arq(j).tam - 11)
-                                        FileGet(ibsa0, tam, a.pst(i).arq(j).pos)
-                                        FileGet(ibsa0, conteudo, a.pst(i).arq(j).pos + 6, False, False)
+                                        ReDim conteudo(InfoBSA.pst(i).arq(j).tam - 11)
+                                        FileGet(ibsa0, tam, InfoBSA.pst(i).arq(j).pos)
+                                        FileGet(ibsa0, conteudo, InfoBSA.pst(i).arq(j).pos + 6, False, False)
                                     Case 3
-                                        FileGet(ibsa0, d, a.pst(i).arq(j).pos)
+                                        FileGet(ibsa0, d, InfoBSA.pst(i).arq(j).pos)
                                         marca = d
-                                        ReDim conteudo(a.pst(i).arq(j).tam - marca - 7)
-                                        a.pst(i).arq(j).fnome = Space(marca)
-                                        FileGet(ibsa0, a.pst(i).arq(j).fnome, a.pst(i).arq(j).pos + 1, False)
-                                        FileGet(ibsa0, conteudo, a.pst(i).arq(j).pos + marca + 3, False, False)
+                                        ReDim conteudo(InfoBSA.pst(i).arq(j).tam - marca - 7)
+                                        InfoBSA.pst(i).arq(j).fnome = Space(marca)
+                                        FileGet(ibsa0, InfoBSA.pst(i).arq(j).fnome, InfoBSA.pst(i).arq(j).pos + 1, False)
+                                        FileGet(ibsa0, conteudo, InfoBSA.pst(i).arq(j).pos + marca + 3, False, False)
                                     Case 4
-                                        FileGet(ibsa0, d, a.pst(i).arq(j).pos)
+                                        FileGet(ibsa0, d, InfoBSA.pst(i).arq(j).pos)
                                         marca = d
-                                        ReDim conteudo(a.pst(i).arq(j).tam - marca - 11)
-                                        a.pst(i).arq(j).fnome = Space(marca)
-                                        FileGet(ibsa0, a.pst(i).arq(j).fnome, a.pst(i).arq(j).pos + 1, False)
-                                        FileGet(ibsa0, conteudo, a.pst(i).arq(j).pos + marca + 7, False, False)
+                                        ReDim conteudo(InfoBSA.pst(i).arq(j).tam - marca - 11)
+                                        InfoBSA.pst(i).arq(j).fnome = Space(marca)
+                                        FileGet(ibsa0, InfoBSA.pst(i).arq(j).fnome, InfoBSA.pst(i).arq(j).pos + 1, False)
+                                        FileGet(ibsa0, conteudo, InfoBSA.pst(i).arq(j).pos + marca + 7, False, False)
                                     Case 5
                                         k = 0
                                         ' Every form failed: what a failed one wrote must not be packed in step 2.
@@ -299,15 +299,15 @@ Module BSA
 
                         Next opcao
 
-                        a.pst(i).arq(j).compress = k
+                        InfoBSA.pst(i).arq(j).compress = k
                         If k = 0 Then Continue For
 
                     Else 'BSA descompactado
 
-                        ReDim conteudo(a.pst(i).arq(j).tam - 1)
+                        ReDim conteudo(InfoBSA.pst(i).arq(j).tam - 1)
 
                         'LeBSA não compactado
-                        FileGet(ibsa0, conteudo, a.pst(i).arq(j).pos, False, False)
+                        FileGet(ibsa0, conteudo, InfoBSA.pst(i).arq(j).pos, False, False)
 
                         ibsa2 = FreeFile()
                         FileOpen(ibsa2, DirTMP, OpenMode.Binary, OpenAccess.Default)
@@ -316,7 +316,7 @@ Module BSA
 
                     End If
 
-                    Form1.OptDDS(DirTMP, False, True, UCase(a.nome) & ".BSA: ")
+                    Form1.OptDDS(DirTMP, False, True, UCase(InfoBSA.nome) & ".BSA: ")
 
                 End If
 
@@ -326,10 +326,10 @@ Module BSA
 
         '重新编译文件
 
-        Form1.OptDDS("", True, True, UCase(a.nome) & ".BSA: ")
+        Form1.OptDDS("", True, True, UCase(InfoBSA.nome) & ".BSA: ")
 
-        If a.compressed Then
-            a.compress = True
+        If InfoBSA.compressed Then
+            InfoBSA.compress = True
         End If
 
         ibsa1 = FreeFile()
@@ -340,19 +340,19 @@ Module BSA
         FileGet(ibsa0, conteudo, 1, False, False)
         FilePut(ibsa1, conteudo, 1)
 
-        For i = 0 To a.QP - 1
-            For j = 0 To a.pst(i).qarq - 1
+        For i = 0 To InfoBSA.QP - 1
+            For j = 0 To InfoBSA.pst(i).qarq - 1
                 Application.DoEvents()
 
                 If Not Form1.btStop.Enabled Then
                     Exit For
                 End If
 
-                Form1.txtObs.Text = "(Step 2/2) " & UCase(a.nome) & ".BSA: " & a.pst(i).arq(j).nome
+                Form1.txtObs.Text = "(Step 2/2) " & UCase(InfoBSA.nome) & ".BSA: " & InfoBSA.pst(i).arq(j).nome
 
                 Form1.Progresso.Value = Form1.Progresso.Value + 1
 
-                DirTMP = Form1.PData & a.pst(i).nome & "\" & a.pst(i).arq(j).nome
+                DirTMP = Form1.PData & InfoBSA.pst(i).nome & "\" & InfoBSA.pst(i).arq(j).nome
 
                 If DentroDaPasta(Form1.PData, DirTMP) AndAlso Dir(DirTMP, vbNormal) <> "" Then 'verifica se o arquivo do diretorio DDSopt existe
 
@@ -363,47 +363,47 @@ Module BSA
                     FileGet(ibsa2, conteudo)
 
                     FileClose(ibsa2)
-                    IsDDS = False
+                    pronto = False
 
                 Else
                     'LeBSA descompressed
-                    ReDim conteudo(a.pst(i).arq(j).tam - 1)
-                    FileGet(ibsa0, conteudo, a.pst(i).arq(j).pos, False, False)
-                    If a.compressed Then
-                        IsDDS = True
+                    ReDim conteudo(InfoBSA.pst(i).arq(j).tam - 1)
+                    FileGet(ibsa0, conteudo, InfoBSA.pst(i).arq(j).pos, False, False)
+                    If InfoBSA.compressed Then
+                        pronto = True
                     Else
-                        IsDDS = False
+                        pronto = False
                     End If
 
                 End If
 
-                If a.compress And Not IsDDS Then 'BSA deve ser compactado
+                If InfoBSA.compress And Not pronto Then 'BSA deve ser compactado
 
                     marca = conteudo.Length
 
                     conteudov = Ionic.Zlib.ZlibStream.CompressBuffer(conteudo)
                     tamv = conteudov.Length
 
-                    If a.pst(i).arq(j).compress = 0 Then
+                    If InfoBSA.pst(i).arq(j).compress = 0 Then
                         If k <> 0 Then
-                            a.pst(i).arq(j).compress = k
+                            InfoBSA.pst(i).arq(j).compress = k
                         Else
-                            a.pst(i).arq(j).compress = 2
+                            InfoBSA.pst(i).arq(j).compress = 2
                         End If
                     End If
 
-                    If a.pst(i).arq(j).compress = 3 Or a.pst(i).arq(j).compress = 4 Then
+                    If InfoBSA.pst(i).arq(j).compress = 3 Or InfoBSA.pst(i).arq(j).compress = 4 Then
 
-                        If a.pst(i).arq(j).fnome = Nothing Then
-                            a.pst(i).arq(j).fnome = a.pst(i).nome & "\" & a.pst(i).arq(j).nome
+                        If InfoBSA.pst(i).arq(j).fnome = Nothing Then
+                            InfoBSA.pst(i).arq(j).fnome = InfoBSA.pst(i).nome & "\" & InfoBSA.pst(i).arq(j).nome
                         End If
 
-                        tamv = tamv + (a.pst(i).arq(j).fnome.Length + 1)
+                        tamv = tamv + (InfoBSA.pst(i).arq(j).fnome.Length + 1)
 
                     End If
 
                     '原始大小
-                    If a.pst(i).arq(j).compress = 2 Or a.pst(i).arq(j).compress = 4 Then
+                    If InfoBSA.pst(i).arq(j).compress = 2 Or InfoBSA.pst(i).arq(j).compress = 4 Then
                         tamv = tamv + 4
                     End If
 
@@ -411,15 +411,15 @@ Module BSA
 
                     pa = 0
 
-                    If a.pst(i).arq(j).compress = 3 Or a.pst(i).arq(j).compress = 4 Then
-                        conteudo(pa) = Convert.ToByte(a.pst(i).arq(j).fnome.Length)
-                        For pa = 1 To a.pst(i).arq(j).fnome.Length
-                            conteudo(pa) = CByte(Asc(Mid(a.pst(i).arq(j).fnome, pa, 1)))
+                    If InfoBSA.pst(i).arq(j).compress = 3 Or InfoBSA.pst(i).arq(j).compress = 4 Then
+                        conteudo(pa) = Convert.ToByte(InfoBSA.pst(i).arq(j).fnome.Length)
+                        For pa = 1 To InfoBSA.pst(i).arq(j).fnome.Length
+                            conteudo(pa) = CByte(Asc(Mid(InfoBSA.pst(i).arq(j).fnome, pa, 1)))
                         Next
                     End If
 
                     '原始大小
-                    If a.pst(i).arq(j).compress = 2 Or a.pst(i).arq(j).compress = 4 Then
+                    If InfoBSA.pst(i).arq(j).compress = 2 Or InfoBSA.pst(i).arq(j).compress = 4 Then
                         For x = 0 To 3
                             conteudo(pa) = CByte(marca And 255)
                             marca = marca >> 8
@@ -434,40 +434,40 @@ Module BSA
                     Next
                 End If
 
-                FilePut(ibsa1, conteudo.Length, a.pst(i).arq(j).pdat)
+                FilePut(ibsa1, conteudo.Length, InfoBSA.pst(i).arq(j).pdat)
 
-                a.pst(i).arq(j).tam = conteudo.Length
+                InfoBSA.pst(i).arq(j).tam = conteudo.Length
                 If conteudo.Length > 0 Then
-                    a.pst(i).arq(j).marca = conteudo(conteudo.Length - 1)
+                    InfoBSA.pst(i).arq(j).marca = conteudo(conteudo.Length - 1)
                 Else
-                    a.pst(i).arq(j).marca = 0
+                    InfoBSA.pst(i).arq(j).marca = 0
                 End If
 
                 '优化合并相同的文件
-                IsDDS = False
+                pronto = False
                 If Form1.chkBSAMergeInternal.Checked Then
                     For x = 0 To i
-                        For y = 0 To UBound(a.pst(x).arq)
+                        For y = 0 To UBound(InfoBSA.pst(x).arq)
                             If x = i And y = j Then
                                 Exit For
                             End If
-                            If conteudo.Length = a.pst(x).arq(y).tam Then
-                                If a.pst(i).arq(j).marca = a.pst(x).arq(y).marca Then
+                            If conteudo.Length = InfoBSA.pst(x).arq(y).tam Then
+                                If InfoBSA.pst(i).arq(j).marca = InfoBSA.pst(x).arq(y).marca Then
                                     ReDim Preserve conteudov(conteudo.Length - 1)
-                                    FileGet(ibsa1, conteudov, a.pst(x).arq(y).pos)
-                                    IsDDS = True
+                                    FileGet(ibsa1, conteudov, InfoBSA.pst(x).arq(y).pos)
+                                    pronto = True
                                     For pa = 0 To conteudo.Length - 1
                                         If conteudo(pa) <> conteudov(pa) Then
-                                            IsDDS = False
+                                            pronto = False
                                             Exit For
                                         End If
                                     Next
-                                    If IsDDS Then
+                                    If pronto Then
                                         'arquivo duplicado
-                                        F1 &= "Unified: ...\" & a.pst(i).arq(j).nome & " = ...\" & a.pst(x).arq(y).nome & _
+                                        unificados &= "Unified: ...\" & InfoBSA.pst(i).arq(j).nome & " = ...\" & InfoBSA.pst(x).arq(y).nome & _
                                         "    ( -" & Format(conteudo.Length / 1024, "#,##0") & " Kb)" & vbCrLf
-                                        a.pst(i).arq(j).pos = a.pst(x).arq(y).pos
-                                        FilePut(ibsa1, (a.pst(x).arq(y).pos - 1), (a.pst(i).arq(j).pdat + 4))
+                                        InfoBSA.pst(i).arq(j).pos = InfoBSA.pst(x).arq(y).pos
+                                        FilePut(ibsa1, (InfoBSA.pst(x).arq(y).pos - 1), (InfoBSA.pst(i).arq(j).pdat + 4))
                                         x = i
                                         y = j
                                         Exit For
@@ -479,12 +479,12 @@ Module BSA
                     Next x
                 End If
 
-                If Not IsDDS Then
+                If Not pronto Then
 
                     'Grava as posições dos arquivos em tfrpastas
-                    a.pst(i).arq(j).pos = pos
+                    InfoBSA.pst(i).arq(j).pos = pos
 
-                    FilePut(ibsa1, (pos - 1), (a.pst(i).arq(j).pdat + 4))
+                    FilePut(ibsa1, (pos - 1), (InfoBSA.pst(i).arq(j).pdat + 4))
 
                     Try
                         FilePut(ibsa1, conteudo, pos)
@@ -506,7 +506,7 @@ Module BSA
         Next
 
         FileGet(ibsa0, marca, 13)
-        If a.compress Then
+        If InfoBSA.compress Then
             marca = marca Or &H4
         End If
 
@@ -528,9 +528,9 @@ Module BSA
 
         If FileLen(ArqBSA) > FileLen(ArqBSA & ".tmp") And Form1.btStop.Enabled Then
 
-            u = F1 & UCase(a.nome) & ".BSA => "
+            u = unificados & UCase(InfoBSA.nome) & ".BSA => "
 
-            If a.compressed = False And a.compress = True Then
+            If InfoBSA.compressed = False And InfoBSA.compress = True Then
                 u = u & "压缩 " '压缩
             Else
                 u = u & "优化 " '优化
@@ -573,9 +573,9 @@ Module BSA
                         If Dir(ArqBSA & ".bak", vbNormal) <> "" Then Kill(ArqBSA) Else Rename(ArqBSA, ArqBSA & ".bak")
                     End If
                     Rename(ArqBSA & ".tmp", ArqBSA)
-                    FIA.CreationTime = a.dia1
-                    FIA.LastWriteTime = a.dia2
-                    FIA.LastAccessTime = a.dia3
+                    FIA.CreationTime = InfoBSA.dia1
+                    FIA.LastWriteTime = InfoBSA.dia2
+                    FIA.LastAccessTime = InfoBSA.dia3
                 End If
 
             Catch ex As Exception
@@ -583,7 +583,7 @@ Module BSA
 
         Else
             If Form1.btStop.Enabled Then
-                Form1.txtLog.AppendText(UCase(a.nome) & ".BSA => is already optimized." & vbCrLf)
+                Form1.txtLog.AppendText(UCase(InfoBSA.nome) & ".BSA => is already optimized." & vbCrLf)
             Else
                 Form1.txtLog.AppendText("Canceled." & vbCrLf)
             End If
