@@ -11,7 +11,7 @@ Partial Public Class Form1
         ' An empty name gives "[]", which the header tests treat like ALL or ANYONE.
         GAME = "[" & UCase(GAME) & "]"
         ' Starts True so keys above the first header line are read.
-        Dim frl As Boolean = True
+        Dim lerChaves As Boolean = True
         ' Runs even when no INI file exists.
         PreserveReset()
         ' The file name is relative, so it is looked for in the current directory.
@@ -30,15 +30,15 @@ Partial Public Class Form1
                 If linha = "" Then 'ignora linhas vazias
                 ElseIf InStr(linha, "==") Then 'ignora linhas condicionais VoiceOver
                 ElseIf j = 0 Then 'da linha se não encontra '='
-                    ' A line without "=" is taken as a header line; frl decides whether the keys
+                    ' A line without "=" is taken as a header line; lerChaves decides whether the keys
                     ' after it are read.
-                    If InStr(linha, "[") > 0 Then frl = False
-                    If GAME = "[]" Or GAME = "[ANYONE]" Or GAME = "[ALL]" Then frl = True
-                    If InStr(linha, GAME) > 0 Then frl = True
-                    If InStr(linha, "[COMMON]") > 0 Then frl = True
-                    If InStr(linha, "[ALL]") > 0 Then frl = True
-                    If InStr(linha, "[ANYONE]") > 0 Then frl = True
-                ElseIf frl Then
+                    If InStr(linha, "[") > 0 Then lerChaves = False
+                    If GAME = "[]" Or GAME = "[ANYONE]" Or GAME = "[ALL]" Then lerChaves = True
+                    If InStr(linha, GAME) > 0 Then lerChaves = True
+                    If InStr(linha, "[COMMON]") > 0 Then lerChaves = True
+                    If InStr(linha, "[ALL]") > 0 Then lerChaves = True
+                    If InStr(linha, "[ANYONE]") > 0 Then lerChaves = True
+                ElseIf lerChaves Then
                     chave = UCase(Trim(Strings.Left(linha, j - 1)))
                     ' The value is everything after the first "=", so "BACKUP = zip=D:\Bk\" gives
                     ' key BACKUP and value "zip=D:\Bk\", which the BACKUP case splits again.
@@ -51,15 +51,15 @@ Partial Public Class Form1
                     ' key is kept only when the preset matches: min for index 0 or no selection,
                     ' med for 1, max for 2. Otherwise it is blanked so no Case matches.
                     j = InStr(chave, ")")
-                    Dim Protype As String
+                    Dim prefixo As String
                     If j > 0 Then
-                        Protype = LCase(Trim(Strings.Left(chave, j)))
+                        prefixo = LCase(Trim(Strings.Left(chave, j)))
                         chave = Trim(Strings.Right(chave, Len(chave) - j))
-                        If InStr(Protype, "min") > 0 And (selPreset.SelectedIndex = 0 Or selPreset.SelectedIndex = -1) Then
+                        If InStr(prefixo, "min") > 0 And (selPreset.SelectedIndex = 0 Or selPreset.SelectedIndex = -1) Then
                             chave = chave
-                        ElseIf InStr(Protype, "med") > 0 And selPreset.SelectedIndex = 1 Then
+                        ElseIf InStr(prefixo, "med") > 0 And selPreset.SelectedIndex = 1 Then
                             chave = chave
-                        ElseIf InStr(Protype, "max") > 0 And selPreset.SelectedIndex = 2 Then
+                        ElseIf InStr(prefixo, "max") > 0 And selPreset.SelectedIndex = 2 Then
                             chave = chave
                         Else
                             chave = ""
