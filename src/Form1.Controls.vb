@@ -271,7 +271,7 @@ Saida:
         Dim blFile As Integer
         Dim SL As Boolean
         Dim N As Integer
-        Dim ordi As Int32
+        Dim marca As Int32
         ' Button7 checks every eligible archive and Button8 unchecks them all; both share this
         ' loop.
         If sender.Name = "Button7" Then SL = True Else SL = False
@@ -282,11 +282,11 @@ Saida:
             Else
                 blFile = FreeFile()
                 FileOpen(blFile, lbPasta.Text & Trim(Strings.Left(lstBSA.Items(N), 40)), OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
-                FileGet(blFile, ordi, 13)
+                FileGet(blFile, marca, 13)
                 FileClose(blFile)
                 ' Any set bit above the low byte, the mark bit included, keeps the archive
                 ' unchecked. Only archives with a zero upper flag word can be selected.
-                If (ordi And &HFFFFFF00) <> 0 Then
+                If (marca And &HFFFFFF00) <> 0 Then
                     lstBSA.SetItemChecked(N, False)
                 Else
                     lstBSA.SetItemChecked(N, SL)
@@ -330,21 +330,21 @@ Saida:
         txtAbout.Text = TXT
     End Sub
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
-        Dim bin As Integer
-        Dim BSA As Integer
+        Dim marca As Integer
+        Dim ibsa As Integer
         Dim Sel As Object
         ' Paths are built from PData, so it is synced with the folder box before any file is
         ' opened.
         If PData <> lbPasta.Text Then PData = lbPasta.Text
         For Each Sel In lstBSA.CheckedItems
             Sel = PData & Trim(Strings.Left(Sel, 40))
-            BSA = FreeFile()
-            FileOpen(BSA, Sel, OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.Shared)
-            FileGet(BSA, bin, 13)
+            ibsa = FreeFile()
+            FileOpen(ibsa, Sel, OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.Shared)
+            FileGet(ibsa, marca, 13)
             ' Only the top (mark) bit is cleared. The other 31 bits are written back as read;
             ' 1-based position 13 again means byte offset 12.
-            FilePut(BSA, bin And &H7FFFFFFF, 13)
-            FileClose(BSA)
+            FilePut(ibsa, marca And &H7FFFFFFF, 13)
+            FileClose(ibsa)
         Next
         ' Passing Nothing works because that handler never reads sender or e. It rebuilds the list
         ' so the M column shows the new flags.
